@@ -123,7 +123,7 @@ Friend Class Form1
 			If dwBytes > 0 Then
 				' Row width in 32-bit words. Example: width 100 at 1 bit per pixel gives 3.125,
 				' stored as 3, plus 1 for the remainder, so 4 words or 16 bytes per row.
-				imgCp = BIH.biWidth * BitCount / 32
+				imgCp = BIH.biWidth * BitCount \ 32
 				Debug.Print("prologue() dwBytes = m_lpBMIH->biWidth * BitCount / 32:     " & imgCp & " ワード")
 				If (.biWidth * BitCount) Mod 32 <> 0 Then
 					imgCp = imgCp + 1
@@ -168,7 +168,7 @@ Friend Class Form1
 		' -----------------------------------------------------------------------------
 		' -- 読み込んだBitmapファイルを画面に表示する。
 		' -----------------------------------------------------------------------------
-		Image1.Image = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath & "\" & fname)   'ファイルから画像を読み込む
+		Image1.Image = System.Drawing.Image.FromFile(IO.Path.Combine(My.Application.Info.DirectoryPath, fname))   'ファイルから画像を読み込む
 
 		' -----------------------------------------------------
 		'  outp0001: OCR認識した文字列が白黒のDotで表現されたBitmap
