@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports Xunit
-
 ''' <summary>
 ''' Shows Form1 once, as the program does, so that its Load runs, and keeps the Debug.Print log.
 ''' </summary>
