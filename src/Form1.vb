@@ -81,9 +81,8 @@ Friend Class Form1
 		' 直接ext data(ninsyou.bin)を渡せるが問題の単純化のためbmpファイルを使う。
 		' ただし、extrecした文字コードを見せないとだめなので、bmpのオフセットを利用する。
 		' bmpのフォーマットを調べる。
-		fname = "samp0022.bmp"
-		' Opened by relative name, so this reads from the current directory, while the display
-		' step loads the file from the application directory.
+		fname = IO.Path.Combine(My.Application.Info.DirectoryPath, "samp0022.bmp")
+		' Read from the application directory, the same file that the display step loads.
 		FileOpen(1, fname, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
 
 		' bmpのファイルヘッダを読み込む.
@@ -119,8 +118,8 @@ Friend Class Form1
 		' 1ラインは境界アライメントが32bitになっているが、これは以下の通り計算する。
 		With BIH
 			dwBytes = .biSizeimage
-			' When biSizeimage is 0 this block is skipped, so imgCp stays 0 and imgNp becomes 0.
-			If dwBytes > 0 Then
+			' An uncompressed bitmap may leave biSizeimage 0; its row length is still computed.
+			If dwBytes > 0 OrElse .biCompression = 0 Then
 				' Row width in 32-bit words. Example: width 100 at 1 bit per pixel gives 3.125,
 				' stored as 3, plus 1 for the remainder, so 4 words or 16 bytes per row.
 				imgCp = BIH.biWidth * BitCount \ 32
@@ -168,7 +167,7 @@ Friend Class Form1
 		' -----------------------------------------------------------------------------
 		' -- 読み込んだBitmapファイルを画面に表示する。
 		' -----------------------------------------------------------------------------
-		Image1.Image = System.Drawing.Image.FromFile(IO.Path.Combine(My.Application.Info.DirectoryPath, fname))   'ファイルから画像を読み込む
+		Image1.Image = System.Drawing.Image.FromFile(fname)   'ファイルから画像を読み込む
 
 		' -----------------------------------------------------
 		'  outp0001: OCR認識した文字列が白黒のDotで表現されたBitmap
@@ -284,15 +283,13 @@ Friend Class Form1
 		' ヌル文字('\0' X00)が現れるまで
 		' ヌル文字（\0)は'\r')として返ってくる
 		For cnt = 0 To UBound(bytAry)
-			' Each byte becomes one character; scanning stops at the first byte 13, or at the end
-			' of the array when none is found.
-			If Chr(bytAry(cnt)) = ControlChars.Cr Then
+			' Scanning stops at the first byte 13, or at the end of the array when none is found;
+			' the bytes before it are Shift_JIS text, whose double-byte characters never hold 13.
+			If bytAry(cnt) = 13 Then
 				Exit For
-			Else
-				chwk = Chr(bytAry(cnt))
-				retStr = retStr & chwk
 			End If
 		Next
+		retStr = System.Text.Encoding.GetEncoding(932).GetString(bytAry, 0, cnt)
 
 		Return (retStr)
 

@@ -46,6 +46,20 @@ Public Class Form1Tests
 		Assert.Equal(New Drawing.Size(313, 49), loaded.Form.Image1.Image.Size)
 		Dim imgNp As FieldInfo = GetType(Project1.Form1).GetField("imgNp", BindingFlags.NonPublic Or BindingFlags.Instance)
 		Assert.Equal(40S, imgNp.GetValue(loaded.Form))
+
+		' An uncompressed bitmap may leave its image size field (offset 34) 0.
+		Dim bmp As Byte() = File.ReadAllBytes("samp0022.bmp")
+		Dim unsized As Byte() = DirectCast(bmp.Clone(), Byte())
+		Array.Clear(unsized, 34, 4)
+		Dim form As New Project1.Form1()
+		Try
+			File.WriteAllBytes("samp0022.bmp", unsized)
+			GetType(Project1.Form1).GetMethod("prologue", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, Nothing)
+			Assert.Equal(40S, imgNp.GetValue(form))
+		Finally
+			form.Dispose()
+			File.WriteAllBytes("samp0022.bmp", bmp)
+		End Try
 	End Sub
 
 	<Fact>
@@ -62,6 +76,7 @@ Public Class Form1Tests
 		Dim prnByteData As MethodInfo = GetType(Project1.Form1).GetMethod("PrnByteData", BindingFlags.NonPublic Or BindingFlags.Instance)
 		Assert.Equal("AB", prnByteData.Invoke(loaded.Form, {New Byte() {65, 66, 13, 67, 13}}))
 		Assert.Equal("ABC", prnByteData.Invoke(loaded.Form, {New Byte() {65, 66, 67}}))
+		Assert.Equal("テスト", prnByteData.Invoke(loaded.Form, {New Byte() {&H83, &H65, &H83, &H58, &H83, &H67, 13}}))
 	End Sub
 
 End Class
