@@ -278,7 +278,6 @@ Friend Class Form1
 		' A Short counter limits the input to 32768 elements.
 		Dim cnt As Short
 		Dim retStr As String = ""
-		Dim chwk As String = ""
 
 		' ヌル文字('\0' X00)が現れるまで
 		' ヌル文字（\0)は'\r')として返ってくる
