@@ -20,7 +20,7 @@ Friend Class Form1
 	Private imgNp As Short
 	Private mojisyup As Byte
 	Private kasuretogirefp As Byte
-	Private layout_Renamed As Byte
+	Private layoutType As Byte
 	Private x1 As Integer
 	Private y1 As Integer
 	Private x2 As Integer
@@ -199,7 +199,7 @@ Friend Class Form1
 		kasuretogirefp = 1
 
 		' レイアウト型
-		layout_Renamed = 2
+		layoutType = 2
 
 		' 認識範囲
 		x1 = 1
@@ -215,7 +215,7 @@ Friend Class Form1
 		Debug.Print("testprg() imgNp:          " & imgNp)
 		Debug.Print("testprg() mojisyup:       " & mojisyup)
 		Debug.Print("testprg() kasuretogirefp: " & kasuretogirefp)
-		Debug.Print("testprg() layout:         " & layout_Renamed)
+		Debug.Print("testprg() layout:         " & layoutType)
 		Debug.Print("testprg() x1:             " & x1)
 		Debug.Print("testprg() y1:             " & y1)
 		Debug.Print("testprg() x2:             " & x2)
@@ -237,7 +237,7 @@ Friend Class Form1
 		' Passing an array element ByRef gives the engine its address, here the first pixel byte
 		' and the start of the result buffer.
 		kekka = hordll_rec(userid, imgXp, imgYp, imgNp, mojisyup, _
-							kasuretogirefp, layout_Renamed, _
+							kasuretogirefp, layoutType, _
 							x1, y1, x2, y2, _
 							ninImg(bfOffBits), rectxt(0))
 		Debug.Print("testprg()  hordll_rec() OCR変換処理結果: " & kekka)
