@@ -188,7 +188,6 @@ Friend Class Form1
 		Dim kekka As Integer
 		Dim i As Short
 		Dim rslt As Object
-		Dim byteAry() As Byte
 
 		' 入力用パラメータ
 		' 全角／半角フラグ
