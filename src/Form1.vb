@@ -187,7 +187,7 @@ Friend Class Form1
 	Private Sub testprg()
 		Dim kekka As Integer
 		Dim i As Short
-		Dim rslt As Object
+		Dim rslt As String
 
 		' 入力用パラメータ
 		' 全角／半角フラグ
@@ -262,7 +262,7 @@ Friend Class Form1
 		Debug.Print("testprg()  結果文字列: " & rslt)
 
 		' 認識した文字列をテキストボックスに出力する
-		Text1.Text = CStr(rslt)
+		Text1.Text = rslt
 
 	End Sub
 
