@@ -276,7 +276,6 @@ Friend Class Form1
 	Private Function PrnByteData(ByRef bytAry() As Byte) As String
 		' A Short counter limits the input to 32768 elements.
 		Dim cnt As Short
-		Dim retStr As String = ""
 
 		' ヌル文字('\0' X00)が現れるまで
 		' ヌル文字（\0)は'\r')として返ってくる
@@ -287,9 +286,7 @@ Friend Class Form1
 				Exit For
 			End If
 		Next
-		retStr = System.Text.Encoding.GetEncoding(932).GetString(bytAry, 0, cnt)
-
-		Return (retStr)
+		Return System.Text.Encoding.GetEncoding(932).GetString(bytAry, 0, cnt)
 
 	End Function
 
